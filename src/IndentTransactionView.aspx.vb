@@ -479,6 +479,24 @@ Public Class IndentTransactionView
     End Function
 
     ''' <summary>
+    ''' The picking list of txtOutlet (autoComplete.js): code and name of the outlets whose name
+    ''' starts with prefix.
+    ''' </summary>
+    <WebMethod(EnableSession:=True)>
+    Public Shared Function GetOutletList(ByVal prefix As String) As List(Of Object())
+        Return New IndentBLL().GetOutletList(prefix).Rows.Cast(Of DataRow).Select(Function(r) r.ItemArray).ToList
+    End Function
+
+    ''' <summary>
+    ''' The picking list of txtItem, or of txtItemAlias when byAlias: code, name and alias of the
+    ''' items that start with prefix.
+    ''' </summary>
+    <WebMethod()>
+    Public Shared Function GetItemList(ByVal prefix As String, ByVal byAlias As Boolean) As List(Of Object())
+        Return New IndentBLL().GetItemList(prefix, byAlias).Rows.Cast(Of DataRow).Select(Function(r) r.ItemArray).ToList
+    End Function
+
+    ''' <summary>
     ''' This is the same Word export as imgbtnword_Click, but it ends with Flush and Close instead
     ''' of CompleteRequest.
     ''' </summary>
