@@ -11,6 +11,8 @@
     <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css" rel="stylesheet" />
         <link rel="stylesheet" href="../CSS/EMRStyle.css" type="text/css" />
     
+ <script src="../node_modules/jquery/dist/jquery.min.js" type="text/javascript"></script>
+ <script src="../node_modules/jquery-ui-dist/jquery-ui.min.js" type="text/javascript"></script>
  <script src="../Js/Master.js" type="text/javascript" language="javascript"></script>
 
    <script src="../JS/autoComplete.js" type="text/javascript" language="javascript"></script>
@@ -35,7 +37,7 @@
        {
             if (event.keyCode == 82)    //For R Button Press
              {
-                  document.getElementById('btnSearchCollapse').click();             
+                  document.getElementById('btnSearch').click();             
              }
             
             if (event.keyCode == 67)    //For C Button Press
