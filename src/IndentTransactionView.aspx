@@ -209,6 +209,10 @@
                 </table>
             </div>
                      </ContentTemplate>
+                <Triggers>
+                    <asp:PostBackTrigger ControlID="hdnWord" />
+                    <asp:PostBackTrigger ControlID="hdnExcel" />
+                </Triggers>
             </asp:updatePanel>
 
             <div class="hid" style="float: right;margin-right: 117px;margin-top:7px;">
@@ -222,7 +226,7 @@
                             <asp:ImageButton id="btnPrint" alt="Print" class ="NewButton hid"
                                                          runat="server" ImageUrl="../img/print.png" Style="width: 18px; height: 18px;"
                                                          Text="Print"
-                                                        title="Print Preview" ToolTip="Print"
+                                                        title="Print Preview" ToolTip="Print" OnClientClick="return PrintPreview();"
                                                          />
                         </div>
 

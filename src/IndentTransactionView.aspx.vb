@@ -389,7 +389,7 @@ Public Class IndentTransactionView
     ''' Exports the grid last shown. InnerHtml set on an HtmlGenericControl comes back in view
     ''' state, so nothing is queried again.
     ''' </summary>
-    Protected Sub btnXls_Click(sender As Object, e As ImageClickEventArgs) Handles btnXls.Click
+    Protected Sub btnXls_Click(sender As Object, e As EventArgs) Handles btnXls.Click, hdnExcel.Click
         Dim stringWrite As New StringWriter()
         Dim htmlWrite As HtmlTextWriter = New HtmlTextWriter(stringWrite)
         Dim insuranceBLL As New InsuranceBLL
@@ -423,6 +423,9 @@ Public Class IndentTransactionView
             Response.Write("<table><tr><td colspan='15' ><br><span style='color:Purple;'>" & "Date and Time : " & Format(Date.Now, "MMM d yyyy dddd HH:mm:ss") & "</span></td></tr></table>")
             Response.Write("<table><tr><td colspan='15' ><span style='color:Purple;'>" & "Printed User : " & Session("UserName") & "</span></td></tr></table>")
             Response.Write("<table><tr><td colspan='15' ><span style='color:Purple;'></span></td></tr></table>")
+            ' CompleteRequest does not stop the page from rendering after the export.
+            Response.Flush()
+            Response.SuppressContent = True
             HttpContext.Current.ApplicationInstance.CompleteRequest()
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
@@ -462,6 +465,8 @@ Public Class IndentTransactionView
             Response.Write("<table><tr><td colspan='15' ><span style='color:Purple;'>" & "Printed User : " & Session("UserName") & "</span></td></tr></table>")
             Response.Write("<table><tr><td colspan='15' ><span style='color:Purple;'></span></td></tr></table>")
 
+            Response.Flush()
+            Response.SuppressContent = True
             HttpContext.Current.ApplicationInstance.CompleteRequest()
 
         Catch ex As Exception
