@@ -27,7 +27,7 @@ dotnet build "$ROOT/src/App.vbproj" -nologo -v q
 # PostgreSQL: the first cluster of Debian's packages, or a new one.
 if [ -z "$(pg_lsclusters -h)" ]; then pg_createcluster "$(ls /usr/lib/postgresql | sort -n | tail -n 1)" main; fi
 read -r PGVER PGNAME _ < <(pg_lsclusters -h | head -n 1)
-pg_ctlcluster "$PGVER" "$PGNAME" start 2>/dev/null || true
+pg_ctlcluster "$PGVER" "$PGNAME" start >/dev/null 2>&1 || true
 runuser -u postgres -- psql -q -v ON_ERROR_STOP=1 <<SQL
 DROP DATABASE IF EXISTS $DB WITH (FORCE);
 DROP ROLE IF EXISTS $DB;
@@ -76,7 +76,9 @@ nginx -c "$RUN/nginx.conf"
 # The first request compiles the page; wait for it.
 URL=http://127.0.0.1:$PORT/src/IndentTransactionView.aspx
 for _ in $(seq 1 120); do
-    [ "$(curl -s -o /dev/null -w '%{http_code}' "$URL")" = 302 ] && break
+    if [ "$(curl -s -o /dev/null -w '%{http_code}' "$URL")" = 302 ]; then echo "Serving $URL"; exit 0; fi
     sleep 1
 done
-echo "Serving $URL"
+tail -n 20 "$RUN/fastcgi.log" "$RUN/nginx-error.log" >&2
+echo "The site did not start: $URL" >&2
+exit 1
