@@ -59,7 +59,7 @@ http {
     server {
         listen 127.0.0.1:$PORT;
         root $ROOT;
-        location ~ (/\.|/bin/|/obj/) { return 403; }
+        location ~ (/\.|/bin/|/obj/|/App_Data/) { return 403; }
         location ~ \.(js|css|png|gif|jpg|ico)$ { }
         location / {
             fastcgi_split_path_info ^(.+?\.(?:aspx|asmx|ashx|axd))(/.*)$;
