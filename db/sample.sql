@@ -7,7 +7,8 @@ INSERT INTO app_user VALUES ('U001', 'Anita Rao'), ('U002', 'Ravi Kumar');
 -- U001 may see the Rate column; U002 may not.
 INSERT INTO user_right VALUES ('U001', 'H001', 'IT', 'REP_SHOW_RATE');
 
-INSERT INTO outlet VALUES ('OU01', 'Main Pharmacy', 'H001'), ('OU02', 'Ward Store', 'H001');
+INSERT INTO outlet VALUES ('OU01', 'Main Pharmacy', 'H001'), ('OU02', 'Ward Store', 'H001'),
+    ('OU03', 'Children''s Ward', 'H001');
 
 INSERT INTO item VALUES
     ('IT001', 'PARACETAMOL 500MG TAB', 'PCM500'),
@@ -30,6 +31,7 @@ INSERT INTO stock_transaction (doc_type, docno, docdate, ou_code, it_code, trans
     ('SRET', 'SRET/0001', current_date + time '12:00',     'OU02', 'IT001', 'RETURN',       4, 0, 'B101', 12.5,  15.75, 'Unused'),
     ('DI',   'DI/0003',   current_date + time '15:20',     'OU02', 'IT003', 'ISSUE',        6, 0, 'B303', 20,    28.5,  NULL),
     ('CON',  'CON/0002',  current_date - 5 + time '13:10', 'OU02', 'IT002', 'CONSUMPTION',  2, 1, 'B202', 30.25, 42,    'Ward round'),
-    ('DI',   'DI/0004',   current_date - 10 + time '08:40', 'OU01', 'IT005', 'ISSUE',       2, 0, 'B505', 45,    60,    NULL);
+    ('DI',   'DI/0004',   current_date - 10 + time '08:40', 'OU01', 'IT005', 'ISSUE',       2, 0, 'B505', 45,    60,    NULL),
+    ('ADJ',  'ADJ/0002',  current_date + time '10:00',     'OU03', 'IT005', 'SHORTAGE',     1, 0, 'B505', 45,    60,    'Stock count');
 
 INSERT INTO patient VALUES ('PT000123', 'Meera Nair'), ('PT000456', 'John Mathew'), ('OP2024', 'Sara Thomas');

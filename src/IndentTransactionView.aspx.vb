@@ -291,11 +291,11 @@ Public Class IndentTransactionView
 
                     ' strOUC comes from strData itself, so this Select always finds rows.
                     ' CopyToDataTable would throw on an empty array.
-                    dt2 = strData.Select("OUC_DESC='" & strOUC & "' ").CopyToDataTable().DefaultView.ToTable(True, "TRANSACTION")
+                    dt2 = strData.Select("OUC_DESC='" & Convert.ToString(strOUC).Replace("'", "''") & "' ").CopyToDataTable().DefaultView.ToTable(True, "TRANSACTION")
                     For tr As Integer = 0 To dt2.Rows.Count - 1
                         DisplayRowOncetrans = True
                         Dim strtransaction As Object = dt2.Rows(tr)("TRANSACTION")
-                        Dim PrevData() As DataRow = strData.Select("OUC_DESC='" & strOUC & "' AND TRANSACTION='" & strtransaction & "' ")
+                        Dim PrevData() As DataRow = strData.Select("OUC_DESC='" & Convert.ToString(strOUC).Replace("'", "''") & "' AND TRANSACTION='" & Convert.ToString(strtransaction).Replace("'", "''") & "' ")
                         For Each PreviousBills As DataRow In PrevData
                             If DisplayRowOncetrans Then
                                 ' The count resets at each transaction heading, so Sl# restarts at

@@ -19,6 +19,7 @@ Public Class SearchTests
                         "3 DI/0005 " & Today & " 04:00 PM", grid)
         Assert.Contains("Selling Rate Remarks 1 CON/0001 " & Yesterday & " 02:30 PM Consumption", grid)
         Assert.Contains("Outlet : Ward Store Transaction : DEPARTMENT ISSUE", grid)
+        Assert.Contains("Outlet : Children's Ward Transaction : STOCK ADJUSTMENT", grid)
         Assert.True(grid.IndexOf("Transaction : STOCK CONSUMPTION") < grid.IndexOf("Outlet : Ward Store"))
         Assert.Contains("$('.hid').show();", page.Html)
 
