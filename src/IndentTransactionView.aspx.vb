@@ -38,8 +38,10 @@ Public Class IndentTransactionView
                     _genFun.RunScript(Me, "$('.hid').hide();", True)
                     ' A non-empty CallFrom loads the grid at once in "Inner" mode. In that mode
                     ' the checkboxes are skipped, and the outlet comes only from the OuCode query
-                    ' value.
+                    ' value. The dates take the same default range as below.
                     If Not (IsNothing(Request("CallFrom"))) AndAlso Request("CallFrom").Length > 0 Then
+                        txtFDate.Value = Date.Now.AddDays(-1).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+                        txtTDate.Value = Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
                         LoadGrid("Inner")
                     Else
                         ' The dates use the invariant culture so that they match the "dd/MM/yyyy"

@@ -56,8 +56,9 @@ Public Class ScreenTests
     Public Sub OpenedFromAnotherScreenKeepsToItsOutlet()
         Dim page As New PageClient
         page.SignIn("U001", "?CallFrom=Indent&OuCode=OU02")
-        ' As the code stands, the first load leaves the dates empty, so LoadGrid("Inner") stops there.
-        Assert.Contains("ShowError('Warning','Enter From Date');", page.Html)
+        Assert.Equal(Yesterday, page.Field("txtFDate"))
+        Assert.Contains("Outlet : Ward Store Transaction : DEPARTMENT ISSUE", page.GridText)
+        Assert.DoesNotContain("Main Pharmacy", page.GridText)
 
         page.PostBack("btnSearch", New Dictionary(Of String, String) From {{"txtFDate", Yesterday}, {"txtTDate", Today}})
         Assert.Contains("Outlet : Ward Store", page.GridText)
