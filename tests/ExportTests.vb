@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>The Excel and Word exports and the print preview (jobs 5, 6 and 7).</summary>
+''' <summary>The Excel and Word exports and the print preview.</summary>
 Public Class ExportTests
     <Theory>
     <InlineData("btnXls", True, "PrevPendingBills.xls", "application/vnd.ms-excel")>

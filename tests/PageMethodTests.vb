@@ -3,7 +3,7 @@ Imports System.Text
 Imports System.Web.Script.Serialization
 Imports Xunit
 
-''' <summary>The page methods: PatientNumberConvert (job 9) and the picking lists (job 3).</summary>
+''' <summary>The page methods: PatientNumberConvert and the picking lists.</summary>
 Public Class PageMethodTests
     Private Shared Function Invoke(ByVal page As PageClient, ByVal method As String, ByVal json As String) As Object
         Dim response = page.Post(PageClient.PagePath & "/" & method, New StringContent(json, Encoding.UTF8, "application/json"))

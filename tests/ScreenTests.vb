@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports System.Net
 Imports Xunit
 
-''' <summary>Opening the screen, clearing it, and opening it from another screen (jobs 1, 4 and 8).</summary>
+''' <summary>Opening the screen, clearing it, and opening it from another screen.</summary>
 Public Class ScreenTests
     Friend Shared ReadOnly Yesterday As String = Date.Today.AddDays(-1).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
     Friend Shared ReadOnly Today As String = Date.Today.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)

@@ -1,7 +1,7 @@
 Imports System.Globalization
 Imports Xunit
 
-''' <summary>The search (job 2): its grid, its filters and the checks that stop it.</summary>
+''' <summary>The search: its grid, its filters and the checks that stop it.</summary>
 Public Class SearchTests
     Private Shared ReadOnly Yesterday As String = ScreenTests.Yesterday
     Private Shared ReadOnly Today As String = ScreenTests.Today
