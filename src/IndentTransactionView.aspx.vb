@@ -36,19 +36,17 @@ Public Class IndentTransactionView
                 If Not IsPostBack Then
 
                     _genFun.RunScript(Me, "$('.hid').hide();", True)
+                    ' The dates use the invariant culture so that they match the "dd/MM/yyyy"
+                    ' parse in LoadGrid whatever the server culture is. The default range is
+                    ' yesterday to today.
+                    txtFDate.Value = Date.Now.AddDays(-1).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+                    txtTDate.Value = Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
                     ' A non-empty CallFrom loads the grid at once in "Inner" mode. In that mode
                     ' the checkboxes are skipped, and the outlet comes only from the OuCode query
-                    ' value. The dates take the same default range as below.
+                    ' value.
                     If Not (IsNothing(Request("CallFrom"))) AndAlso Request("CallFrom").Length > 0 Then
-                        txtFDate.Value = Date.Now.AddDays(-1).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
-                        txtTDate.Value = Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
                         LoadGrid("Inner")
                     Else
-                        ' The dates use the invariant culture so that they match the "dd/MM/yyyy"
-                        ' parse in LoadGrid whatever the server culture is. The default range is
-                        ' yesterday to today.
-                        txtFDate.Value = Date.Now.AddDays(-1).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
-                        txtTDate.Value = Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
                         ShowEmptyData()
                     End If
 
